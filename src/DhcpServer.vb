@@ -26,10 +26,8 @@ Public Class DhcpServer
     ' Begin listening for DHCP clients in a background thread
     Public Sub Start()
         LeasePersistence.LoadLeases()
-        ' Release all loaded leases from the pool
-        For Each entry In LeaseTable.Leases.Values
-            pool.Release(entry.IP)
-        Next
+        ' Mark all loaded leases as used in the pool
+        pool.MarkUsedIPs()
 
         running = True
         listener = New UdpClient(New IPEndPoint(bindIP, 67))

@@ -161,9 +161,7 @@ Public Class Form1
                 ' Initialize the IP pool from textbox values
                 Dim pool = IpPool.Generate(txtStartIP.Text, txtEndIP.Text)
                 ' Remove any IPs that are already in the lease table
-                For Each leaseEntry In LeaseTable.Leases.Values
-                    pool.Release(leaseEntry.IP)
-                Next
+                pool.MarkUsedIPs()
 
                 Dim nic As NicItem = TryCast(cmbInterfaces.SelectedItem, NicItem)
                 server = New DhcpServer(pool, nic.IP)
@@ -288,7 +286,7 @@ Public Class Form1
         LeaseTable.Cleanup()
         ' The loop walks backwards so RemoveAt does not shift the items still to be visited.
         For i As Integer = lstLog.Items.Count - 1 To 0 Step -1
-            If lstLog.Items(i).ToString().StartsWith("LEASE:") Then
+            If lstLog.Items(i).ToString() Like "####-##-## ##:##:## LEASE: *" Then
                 lstLog.Items.RemoveAt(i)
             End If
         Next

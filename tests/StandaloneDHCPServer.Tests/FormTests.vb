@@ -1,0 +1,36 @@
+Public Class FormTests
+
+    <Fact>
+    Public Sub StartShowsVersionTrademarkAndTheLanAdapterWithItsRange()
+        Using form As New Form1()
+            form.Show()
+            Assert.Contains(GetType(Form1).Assembly.GetName().Version.ToString(), form.Text)
+            Assert.Equal("Design By: Alex Morgan", form.Controls.Find("txtDesignBy", True)(0).Text)
+            Assert.Contains("lan0 (10.99.0.1)", form.cmbInterfaces.Items.Cast(Of Object).Select(Function(i) i.ToString()))
+            Assert.Equal("10.99.0.100", form.txtStartIP.Text)
+            Assert.Equal("10.99.0.110", form.txtEndIP.Text)
+
+            form.txtStartIP.Text = ""
+            form.btnRefresh.PerformClick()
+            Assert.Contains("lan0 (10.99.0.1)", form.cmbInterfaces.Items.Cast(Of Object).Select(Function(i) i.ToString()))
+            Assert.Equal("10.99.0.100", form.txtStartIP.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HttpSelectorDefaultsToHttpsAndHttpChoiceTurnsItOff()
+        Using selector As New frmHttpSelector("10.99.0.100")
+            selector.Show()
+            selector.btnOpen.PerformClick()
+            Assert.True(selector.UseHttps)
+            Assert.Equal(DialogResult.OK, selector.DialogResult)
+        End Using
+        Using selector As New frmHttpSelector("10.99.0.100")
+            selector.Show()
+            selector.cbProtocol.SelectedItem = "HTTP"
+            selector.btnOpen.PerformClick()
+            Assert.False(selector.UseHttps)
+        End Using
+    End Sub
+
+End Class
