@@ -84,6 +84,8 @@ Public Class Form1
 
         NetworkAdapterDetection()
         InitializeLeaseGrid()
+        ' lstLog marshals Log and RefreshLeases; make its handle now, as it sits on the Logs tab and Mono's InvokeRequired is False for a control with none
+        Dim logHandle As IntPtr = lstLog.Handle
 
     End Sub
     Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click

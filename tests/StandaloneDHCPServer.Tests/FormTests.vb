@@ -18,6 +18,18 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub LogAsksForAnInvokeFromAnotherThreadBeforeTheLogsTabIsShown()
+        Using form As New Form1()
+            form.Show()
+            Dim invokeRequired As Boolean
+            Dim worker As New Threading.Thread(Sub() invokeRequired = form.lstLog.InvokeRequired)
+            worker.Start()
+            worker.Join()
+            Assert.True(invokeRequired)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HttpSelectorDefaultsToHttpsAndHttpChoiceTurnsItOff()
         Using selector As New frmHttpSelector("10.99.0.100")
             selector.Show()
