@@ -27,6 +27,7 @@ Public Class DhcpPacket
     Private Const OPTION_END As Byte = 255
     Public Shared Property ServerIP As IPAddress
     Public Shared Property Option138IP As IPAddress
+    Public Shared Property SubnetMask As IPAddress = IPAddress.Parse("255.255.255.0")
     ' --- Public packet parsing helpers ---
 
     ' Return True if the packet is a DHCP DISCOVER
@@ -159,11 +160,11 @@ Public Class DhcpPacket
         options.AddRange({53, 1, msgType})
 
         ' Subnet mask
-        options.AddRange({1, 4, 255, 255, 255, 0})
+        options.AddRange({1, 4})
+        options.AddRange(DhcpPacket.SubnetMask.GetAddressBytes())
 
-        ' Router, DNS (derived from the assigned IP)
-        Dim rawIP() = ip.GetAddressBytes()
-        rawIP(3) = Math.Max(1, rawIP(3) - 1)  ' subtract 1 from host portion, fallback to .1
+        ' Router, DNS (the server's own address)
+        Dim rawIP() = DhcpPacket.ServerIP.GetAddressBytes()
         options.AddRange({3, 4}) ' router
         options.AddRange(rawIP)
         options.AddRange({6, 4}) ' DNS

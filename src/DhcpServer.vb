@@ -76,7 +76,11 @@ Public Class DhcpServer
                     HandleRequest(mac, hostname, data)
                 End If
 
+            Catch ex As SocketException When ex.SocketErrorCode = SocketError.TimedOut
+                ' No packet within ReceiveTimeout; check running and listen again.
             Catch ex As Exception
+                ' Closing the listener on stop interrupts Receive; only errors while running are logged.
+                If running Then RaiseEvent LogEvent($"{DateTime.Now:HH:mm:ss} ERROR {ex.Message}")
             End Try
         End While
     End Sub
@@ -102,6 +106,9 @@ Public Class DhcpServer
     Private Sub HandleRequest(mac As String, hostname As String, data As Byte())
         Dim requestedIP = DhcpPacket.ParseRequestedIP(data)
         Dim assignedIP As IPAddress = Nothing
+        ' A renewing client sends its address in ciaddr and no option 50.
+        Dim clientIP As New IPAddress(data.Skip(12).Take(4).ToArray())
+        If requestedIP Is Nothing AndAlso Not clientIP.Equals(IPAddress.Any) Then requestedIP = clientIP
 
         If Standalone_DHCP_Server.LeaseTable.HasLease(mac) Then
             Dim existingIP = Standalone_DHCP_Server.LeaseTable.GetLeasedIP(mac)
@@ -111,7 +118,7 @@ Public Class DhcpServer
         Else
             If requestedIP IsNot Nothing AndAlso pool.IsAvailable(requestedIP) Then
                 assignedIP = requestedIP
-            Else
+            ElseIf requestedIP Is Nothing Then
                 assignedIP = pool.GetNextAvailableIP()
             End If
         End If

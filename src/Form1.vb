@@ -117,6 +117,7 @@ Public Class Form1
 
         ' If no adapter holds the IP any more, the range boxes keep their previous values.
         If mask Is Nothing Then Exit Sub
+        DhcpPacket.SubnetMask = mask
 
         ' Calculate network address from IP and subnet mask
         Dim ipBytes = ip.GetAddressBytes()
@@ -129,9 +130,9 @@ Public Class Form1
             broadcastBytes(i) = CType(ipBytes(i) Or (maskBytes(i) Xor 255), Byte)
         Next
 
-        ' Fill txtStartIP and txtEndIP from the network and broadcast addresses
-        txtStartIP.Text = $"{networkBytes(0)}.{networkBytes(1)}.{networkBytes(2)}.{100}"
-        txtEndIP.Text = $"{broadcastBytes(0)}.{broadcastBytes(1)}.{broadcastBytes(2)}.{110}"
+        ' Fill txtStartIP and txtEndIP with host numbers 100 to 110, kept inside the adapter's subnet
+        txtStartIP.Text = $"{networkBytes(0)}.{networkBytes(1)}.{networkBytes(2)}.{networkBytes(3) Or (100 And Not maskBytes(3))}"
+        txtEndIP.Text = $"{networkBytes(0)}.{networkBytes(1)}.{networkBytes(2)}.{networkBytes(3) Or (110 And Not maskBytes(3))}"
     End Sub
 
     Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
@@ -153,6 +154,12 @@ Public Class Form1
                     DhcpPacket.Option138IP = ip
                 Else
                     MessageBox.Show("Invalid IP for Option 138. Please enter a valid IPv4 address.")
+                    ' No server was started, so the window goes back to its stopped state.
+                    btnStart.Text = "Start"
+                    SetBtnStartColor(Color.Green)
+                    txtStartIP.Enabled = True
+                    txtEndIP.Enabled = True
+                    cmbInterfaces.Enabled = True
                     Exit Sub
                 End If
             Else
@@ -185,6 +192,12 @@ Public Class Form1
 
             Catch ex As Exception
                 Log("ERROR: " & ex.Message)
+                ' No server runs, so the window goes back to its stopped state.
+                btnStart.Text = "Start"
+                SetBtnStartColor(Color.Green)
+                txtStartIP.Enabled = True
+                txtEndIP.Enabled = True
+                cmbInterfaces.Enabled = True
             End Try
         Else
             LeasePersistence.SaveLeases()

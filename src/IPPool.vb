@@ -14,8 +14,8 @@ Public Class IpPool
         Dim startBytes = poolStart.GetAddressBytes()
         Dim endBytes = poolEnd.GetAddressBytes()
 
-        For i As Byte = startBytes(3) To endBytes(3)
-            Dim candidateIP As New IPAddress(New Byte() {startBytes(0), startBytes(1), startBytes(2), i})
+        For i As Integer = startBytes(3) To endBytes(3)
+            Dim candidateIP As New IPAddress(New Byte() {startBytes(0), startBytes(1), startBytes(2), CByte(i)})
 
             If Not usedIPs.Contains(candidateIP.ToString()) Then
                 ' Marked used on hand-out; only Release frees it.
@@ -29,7 +29,10 @@ Public Class IpPool
     End Function
 
     Public Function IsAvailable(ip As IPAddress) As Boolean
-        Return Not usedIPs.Contains(ip.ToString())
+        ' An address outside the range GetNextAvailableIP walks is not this pool's to give.
+        Dim ipBytes = ip.GetAddressBytes(), startBytes = poolStart.GetAddressBytes(), endBytes = poolEnd.GetAddressBytes()
+        Return ipBytes.Take(3).SequenceEqual(startBytes.Take(3)) AndAlso ipBytes(3) >= startBytes(3) AndAlso ipBytes(3) <= endBytes(3) AndAlso
+            Not usedIPs.Contains(ip.ToString())
     End Function
 
     Public Shared Function Generate(startIP As String, endIP As String) As IpPool

@@ -32,6 +32,16 @@ Public Class DhcpServerTests
 
     <Fact>
     Public Sub DiscoverIsOfferedAndRequestAckedLoggedAndShownInTheGrid()
+        ' A start that fails leaves the window stopped.
+        Using closeMessageBox As New Windows.Forms.Timer With {.Interval = 300, .Enabled = True}
+            AddHandler closeMessageBox.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToList().ForEach(Sub(f) f.Close())
+            StartServer("10.99.0.110", "no address")
+        End Using
+        Assert.Equal({"Start", "True"}, {form.btnStart.Text, form.txtStartIP.Enabled.ToString()})
+        StartServer("no address")
+        Assert.Equal({"Start", "True"}, {form.btnStart.Text, form.txtStartIP.Enabled.ToString()})
+        Assert.Single(Log(), Function(l) l.StartsWith("ERROR: "))
+
         StartServer("10.99.0.110", "10.99.0.5")
         Assert.Equal("DHCP Server started on lan0 (10.99.0.1)", form.lblmsg.Text)
 
@@ -42,6 +52,7 @@ Public Class DhcpServerTests
         Assert.Equal(ServerIP.GetAddressBytes(), options(54))
         Assert.Equal(New Byte() {0, 0, 0, 120}, options(51))
         Assert.Equal(New Byte() {10, 99, 0, 5}, options(138))
+        Assert.Equal({ServerIP.GetAddressBytes(), ServerIP.GetAddressBytes()}, {options(3), options(6)})
 
         Dim ack = Exchange(Packet(1, 3, HostNameOption("alpha"), RequestedIPOption("10.99.0.100")))
         Assert.Equal(5, TestLan.Options(ack)(53)(0))
@@ -50,6 +61,9 @@ Public Class DhcpServerTests
 
         Dim nak = Exchange(Packet(1, 3, RequestedIPOption("10.99.0.105")))
         Assert.Equal(6, TestLan.Options(nak)(53)(0))
+        ' A client without a lease asking for a taken or a foreign address is refused too.
+        Assert.Equal(6, TestLan.Options(Exchange(Packet(2, 3, RequestedIPOption("10.99.0.100"))))(53)(0))
+        Assert.Equal(6, TestLan.Options(Exchange(Packet(3, 3, RequestedIPOption("192.168.1.50"))))(53)(0))
 
         Pump(0.3)
         Assert.Single(Log(), Function(l) l.Contains($"OFFER {Mac(1)} (alpha) → 10.99.0.100"))
@@ -64,6 +78,13 @@ Public Class DhcpServerTests
         Dim row = form.dgvLeases.Rows(0).Cells
         Assert.Equal({"10.99.0.100", Mac(1), "alpha"}, {row("IP").Value, row("MAC").Value, row("HOST").Value})
         Assert.StartsWith("00:01:", row("LeaseTime").Value.ToString())
+
+        ' A renewal names the leased address in ciaddr alone.
+        Dim renewal = Packet(1, 3)
+        Net.IPAddress.Parse("10.99.0.100").GetAddressBytes().CopyTo(renewal, 12)
+        Dim renewed = Exchange(renewal)
+        Assert.Equal(5, TestLan.Options(renewed)(53)(0))
+        Assert.Equal("10.99.0.100", YourIP(renewed))
     End Sub
 
     <Fact>
