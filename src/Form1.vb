@@ -123,11 +123,9 @@ Public Class Form1
         Dim ipBytes = ip.GetAddressBytes()
         Dim maskBytes = mask.GetAddressBytes()
         Dim networkBytes(3) As Byte
-        Dim broadcastBytes(3) As Byte
 
         For i As Integer = 0 To 3
             networkBytes(i) = CType(ipBytes(i) And maskBytes(i), Byte)
-            broadcastBytes(i) = CType(ipBytes(i) Or (maskBytes(i) Xor 255), Byte)
         Next
 
         ' Fill txtStartIP and txtEndIP with host numbers 100 to 110, kept inside the adapter's subnet
