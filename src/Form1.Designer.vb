@@ -29,7 +29,7 @@ Partial Class Form1
         Me.txtOption138IP = New System.Windows.Forms.TextBox()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.btnRefresh = New System.Windows.Forms.Button()
-        Me.leaseSeconds = New System.Windows.Forms.NumericUpDown()
+        Me.leaseMinutes = New System.Windows.Forms.NumericUpDown()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.txtEndIP = New System.Windows.Forms.TextBox()
         Me.txtStartIP = New System.Windows.Forms.TextBox()
@@ -55,7 +55,7 @@ Partial Class Form1
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.Label5 = New System.Windows.Forms.Label()
         Me.GroupBox1.SuspendLayout()
-        CType(Me.leaseSeconds, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.leaseMinutes, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.StatusStrip1.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.TabControl1.SuspendLayout()
@@ -72,7 +72,7 @@ Partial Class Form1
         Me.GroupBox1.Controls.Add(Me.txtOption138IP)
         Me.GroupBox1.Controls.Add(Me.Label6)
         Me.GroupBox1.Controls.Add(Me.btnRefresh)
-        Me.GroupBox1.Controls.Add(Me.leaseSeconds)
+        Me.GroupBox1.Controls.Add(Me.leaseMinutes)
         Me.GroupBox1.Controls.Add(Me.Label4)
         Me.GroupBox1.Controls.Add(Me.txtEndIP)
         Me.GroupBox1.Controls.Add(Me.txtStartIP)
@@ -126,15 +126,15 @@ Partial Class Form1
         Me.btnRefresh.Text = "Refresh"
         Me.btnRefresh.UseVisualStyleBackColor = True
         '
-        'leaseSeconds
+        'leaseMinutes
         '
-        Me.leaseSeconds.Location = New System.Drawing.Point(105, 90)
-        Me.leaseSeconds.Maximum = New Decimal(New Integer() {1440, 0, 0, 0})
-        Me.leaseSeconds.Name = "leaseSeconds"
-        Me.leaseSeconds.Size = New System.Drawing.Size(104, 20)
-        Me.leaseSeconds.TabIndex = 7
-        Me.ToolTip1.SetToolTip(Me.leaseSeconds, "DHCP lease time")
-        Me.leaseSeconds.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.leaseMinutes.Location = New System.Drawing.Point(105, 90)
+        Me.leaseMinutes.Maximum = New Decimal(New Integer() {1440, 0, 0, 0})
+        Me.leaseMinutes.Name = "leaseMinutes"
+        Me.leaseMinutes.Size = New System.Drawing.Size(104, 20)
+        Me.leaseMinutes.TabIndex = 7
+        Me.ToolTip1.SetToolTip(Me.leaseMinutes, "DHCP lease time")
+        Me.leaseMinutes.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
         'Label4
         '
@@ -382,7 +382,7 @@ Partial Class Form1
         Me.Text = "DHCP Server Lite"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()
-        CType(Me.leaseSeconds, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.leaseMinutes, System.ComponentModel.ISupportInitialize).EndInit()
         Me.StatusStrip1.ResumeLayout(False)
         Me.StatusStrip1.PerformLayout()
         Me.GroupBox2.ResumeLayout(False)
@@ -413,7 +413,7 @@ Partial Class Form1
     Friend WithEvents GroupBox3 As GroupBox
     Friend WithEvents Timer1 As Timer
     Friend WithEvents lblDateTime As ToolStripStatusLabel
-    Friend WithEvents leaseSeconds As NumericUpDown
+    Friend WithEvents leaseMinutes As NumericUpDown
     Friend WithEvents Label4 As Label
     Friend WithEvents btnRefresh As Button
     Protected WithEvents txtCopyright As System.Windows.Forms.Label

@@ -174,7 +174,7 @@ Public Class Form1
                 server = New DhcpServer(pool, nic.IP)
                 ' The control holds minutes (0 to 1440, default 5), so 5 becomes 300 seconds and
                 ' 1440 becomes 86400.
-                server.LeaseSeconds = Convert.ToInt32(leaseSeconds.Value) * 60 ' Convert minutes to seconds
+                server.LeaseSeconds = Convert.ToInt32(leaseMinutes.Value) * 60 ' Convert minutes to seconds
 
                 ' Log and RefreshLeases both marshal to the UI thread, so these events may be
                 ' raised from any thread.

@@ -22,7 +22,7 @@ Public Class DhcpServerTests
         form.txtStartIP.Text = "10.99.0.100"
         form.txtEndIP.Text = endIP
         form.txtOption138IP.Text = option138
-        form.leaseSeconds.Value = 2
+        form.leaseMinutes.Value = 2
         form.btnStart.PerformClick()
     End Sub
 
