@@ -56,7 +56,7 @@ Public Class DhcpServer
 
     ' Periodic cleanup of expired leases
     Private Sub LeaseTimerCallback(state As Object)
-        Standalone_DHCP_Server.LeaseTable.Cleanup()
+        LeaseTable.Cleanup()
         RaiseEvent LeaseUpdateEvent()
     End Sub
 
@@ -88,8 +88,8 @@ Public Class DhcpServer
     Private Sub HandleDiscover(mac As String, hostname As String, data As Byte())
         Dim offerIP As IPAddress
 
-        If Standalone_DHCP_Server.LeaseTable.HasLease(mac) Then
-            offerIP = Standalone_DHCP_Server.LeaseTable.GetLeasedIP(mac)
+        If LeaseTable.HasLease(mac) Then
+            offerIP = LeaseTable.GetLeasedIP(mac)
         Else
             offerIP = pool.GetNextAvailableIP()
         End If
@@ -110,8 +110,8 @@ Public Class DhcpServer
         Dim clientIP As New IPAddress(data.Skip(12).Take(4).ToArray())
         If requestedIP Is Nothing AndAlso Not clientIP.Equals(IPAddress.Any) Then requestedIP = clientIP
 
-        If Standalone_DHCP_Server.LeaseTable.HasLease(mac) Then
-            Dim existingIP = Standalone_DHCP_Server.LeaseTable.GetLeasedIP(mac)
+        If LeaseTable.HasLease(mac) Then
+            Dim existingIP = LeaseTable.GetLeasedIP(mac)
             If requestedIP IsNot Nothing AndAlso requestedIP.Equals(existingIP) Then
                 assignedIP = existingIP
             End If
@@ -124,7 +124,7 @@ Public Class DhcpServer
         End If
 
         If assignedIP IsNot Nothing Then
-            Standalone_DHCP_Server.LeaseTable.AddLease(mac, assignedIP, LeaseSeconds, hostname)
+            LeaseTable.AddLease(mac, assignedIP, LeaseSeconds, hostname)
             Dim ack = DhcpPacket.BuildAck(data, assignedIP, LeaseSeconds)
             listener.Send(ack, ack.Length, New IPEndPoint(IPAddress.Broadcast, 68))
             RaiseEvent LogEvent($"{DateTime.Now:HH:mm:ss} ASSIGNED {mac} ({hostname}) → {assignedIP}")
