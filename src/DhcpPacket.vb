@@ -61,7 +61,7 @@ Public Class DhcpPacket
         While i < packet.Length
             Dim code = packet(i)
             If code = OPTION_END Then Exit While
-            If code = 0 Then
+            If code = OPTION_PAD Then
                 i += 1
             Else
                 If i + 1 >= packet.Length Then Exit While
@@ -105,7 +105,7 @@ Public Class DhcpPacket
         While i < packet.Length
             Dim code = packet(i)
             If code = OPTION_END Then Exit While
-            If code = 0 Then
+            If code = OPTION_PAD Then
                 i += 1
                 Continue While
             End If
@@ -132,7 +132,7 @@ Public Class DhcpPacket
     End Function
 
     Public Shared Function BuildNak(request As Byte()) As Byte()
-        Return BuildResponse(request, DHCP_NAK, IPAddress.Parse("0.0.0.0"), 0)
+        Return BuildResponse(request, DHCP_NAK, IPAddress.Any, 0)
     End Function
 
     Private Shared Function BuildResponse(request As Byte(), msgType As Byte, ip As IPAddress, leaseSeconds As Integer) As Byte()
@@ -157,38 +157,38 @@ Public Class DhcpPacket
         Dim options As New System.Collections.Generic.List(Of Byte)
 
         ' Message type
-        options.AddRange({53, 1, msgType})
+        options.AddRange({OPTION_DHCP_MESSAGE_TYPE, 1, msgType})
 
         ' Subnet mask
-        options.AddRange({1, 4})
+        options.AddRange({OPTION_SUBNET_MASK, 4})
         options.AddRange(DhcpPacket.SubnetMask.GetAddressBytes())
 
         ' Router, DNS (the server's own address)
         Dim rawIP() = DhcpPacket.ServerIP.GetAddressBytes()
-        options.AddRange({3, 4}) ' router
+        options.AddRange({OPTION_ROUTER, 4})
         options.AddRange(rawIP)
-        options.AddRange({6, 4}) ' DNS
+        options.AddRange({OPTION_DNS, 4})
         options.AddRange(rawIP)
 
         ' Server ID (DHCP server's IP)
-        options.AddRange({54, 4})
+        options.AddRange({OPTION_SERVER_ID, 4})
         options.AddRange(DhcpPacket.ServerIP.GetAddressBytes())
 
 
         ' Lease time
         Dim leaseBytes = BitConverter.GetBytes(IPAddress.HostToNetworkOrder(leaseSeconds))
-        options.AddRange({51, 4})
+        options.AddRange({OPTION_LEASE_TIME, 4})
         options.AddRange(leaseBytes)
 
         ' Control and Provisioning of Wireless Access Points (CAPWAP)
         ' controller IPv4 address
         If DhcpPacket.Option138IP IsNot Nothing Then
-            options.AddRange({138, 4})
+            options.AddRange({OPTION_CAPWAP_AC_Address, 4})
             options.AddRange(DhcpPacket.Option138IP.GetAddressBytes())
         End If
 
         ' End option
-        options.Add(255)
+        options.Add(OPTION_END)
 
         ' Copy options into response
         Array.Copy(options.ToArray(), 0, response, 240, options.Count)
