@@ -67,8 +67,7 @@ Public Class Form1
         Dim Version As Version = Asm.GetName.Version
         Me.Text = "DHCP Server Lite - Version: " & Version.ToString
 
-        ' Dynamically set the copyright and trademark info in txtCopyright
-        Dim copyrightAttr = CType(Attribute.GetCustomAttribute(Asm, GetType(System.Reflection.AssemblyCopyrightAttribute)), System.Reflection.AssemblyCopyrightAttribute)
+        ' Dynamically set the copyright and trademark info in txtCopyright and txtDesignBy
         Dim trademarkAttr = CType(Attribute.GetCustomAttribute(Asm, GetType(System.Reflection.AssemblyTrademarkAttribute)), System.Reflection.AssemblyTrademarkAttribute)
 
         Dim assemblyYear As Integer = 2025
@@ -125,7 +124,7 @@ Public Class Form1
         Dim networkBytes(3) As Byte
 
         For i As Integer = 0 To 3
-            networkBytes(i) = CType(ipBytes(i) And maskBytes(i), Byte)
+            networkBytes(i) = ipBytes(i) And maskBytes(i)
         Next
 
         ' Fill txtStartIP and txtEndIP with host numbers 100 to 110, kept inside the adapter's subnet
@@ -306,7 +305,7 @@ Public Class Form1
         ' One timestamp is taken for the whole batch so all lease lines share it.
         Dim timestamp As String = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
         For Each lease In LeaseTable.Leases
-            lstLog.Items.Add($"{timestamp} LEASE: {lease.Value.ToString()}")
+            lstLog.Items.Add($"{timestamp} LEASE: {lease.Value}")
         Next
         ' This scrolls to the newest line.
         If lstLog.Items.Count > 0 Then lstLog.TopIndex = lstLog.Items.Count - 1
