@@ -388,7 +388,7 @@ Public Class Form1
         Dim selectedNic As NicItem = TryCast(cmbInterfaces.SelectedItem, NicItem)
         If selectedNic Is Nothing Then Exit Sub
 
-        ' Find the adapter description for netsh
+        ' Find the adapter description for the WMI queries in NetworkConfigurator
         Dim adapterDesc As String = Nothing
         ' The adapter is matched by Name, but its description is what is passed on. If the adapter
         ' has disappeared since listing, nothing happens.
