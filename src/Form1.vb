@@ -98,6 +98,17 @@ Public Class Form1
         btnStart.FlatAppearance.BorderColor = backColor
     End Sub
 
+    ''' <summary>
+    ''' Puts the window in its stopped state: a green Start button and the range and adapter editable.
+    ''' </summary>
+    Private Sub ShowStopped()
+        btnStart.Text = "Start"
+        SetBtnStartColor(Color.Green)
+        txtStartIP.Enabled = True
+        txtEndIP.Enabled = True
+        cmbInterfaces.Enabled = True
+    End Sub
+
     Private Sub cmbInterfaces_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbInterfaces.SelectedIndexChanged
         Dim selectedNic = TryCast(cmbInterfaces.SelectedItem, NicItem)
         If selectedNic Is Nothing Then Exit Sub
@@ -152,11 +163,7 @@ Public Class Form1
                 Else
                     MessageBox.Show("Invalid IP for Option 138. Please enter a valid IPv4 address.")
                     ' No server was started, so the window goes back to its stopped state.
-                    btnStart.Text = "Start"
-                    SetBtnStartColor(Color.Green)
-                    txtStartIP.Enabled = True
-                    txtEndIP.Enabled = True
-                    cmbInterfaces.Enabled = True
+                    ShowStopped()
                     Exit Sub
                 End If
             Else
@@ -190,11 +197,7 @@ Public Class Form1
             Catch ex As Exception
                 Log("ERROR: " & ex.Message)
                 ' No server runs, so the window goes back to its stopped state.
-                btnStart.Text = "Start"
-                SetBtnStartColor(Color.Green)
-                txtStartIP.Enabled = True
-                txtEndIP.Enabled = True
-                cmbInterfaces.Enabled = True
+                ShowStopped()
             End Try
         Else
             LeasePersistence.SaveLeases()
@@ -203,11 +206,7 @@ Public Class Form1
             LogStatus("DHCP Server stopped.")
             ' An empty message is the signal to clear the log list.
             Log("")
-            btnStart.Text = "Start"
-            SetBtnStartColor(Color.Green)
-            txtStartIP.Enabled = True
-            txtEndIP.Enabled = True
-            cmbInterfaces.Enabled = True
+            ShowStopped()
         End If
     End Sub
 
