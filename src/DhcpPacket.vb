@@ -164,15 +164,15 @@ Public Class DhcpPacket
         options.AddRange(DhcpPacket.SubnetMask.GetAddressBytes())
 
         ' Router, DNS (the server's own address)
-        Dim rawIP() = DhcpPacket.ServerIP.GetAddressBytes()
+        Dim serverIPBytes() = DhcpPacket.ServerIP.GetAddressBytes()
         options.AddRange({OPTION_ROUTER, 4})
-        options.AddRange(rawIP)
+        options.AddRange(serverIPBytes)
         options.AddRange({OPTION_DNS, 4})
-        options.AddRange(rawIP)
+        options.AddRange(serverIPBytes)
 
         ' Server ID (DHCP server's IP)
         options.AddRange({OPTION_SERVER_ID, 4})
-        options.AddRange(DhcpPacket.ServerIP.GetAddressBytes())
+        options.AddRange(serverIPBytes)
 
 
         ' Lease time
